@@ -1,0 +1,18 @@
+-- The tests' own FE rows: three employees over two paid periods and one empty period.
+INSERT INTO PY7CALCBATCH VALUES (1, 101, 'Week 10', '2026-03-06', '2026-03-10'), (2, 102, 'Week 11', '2026-03-13', '2026-03-17'), (3, 103, 'Week 12', '2026-03-20', '2026-03-24');
+INSERT INTO NAME VALUES (1, 'Ann B Smith', 'Ann', 'B', 'Smith', '1980-01-02', '000-00-0001'), (2, 'Bob Jones', 'Bob', NULL, 'Jones', '1975-05-06', NULL), (3, 'Cy Lee', 'Cy', NULL, 'Lee', NULL, NULL);
+INSERT INTO PY7EMPLOYEES VALUES (1, 'E001', 1), (2, 'E002', 2), (3, 'E003', 3);
+INSERT INTO ADDRESS VALUES (1, E'12 Main St\r\nApt 4', 'Springfield', 'IL', '62701'), (2, '9 Oak Ave', 'Peoria', 'IL', '61602');
+INSERT INTO ADDRESSLINKS VALUES (1, 1, 4), (2, 2, 4);
+INSERT INTO PY7EVENTS VALUES (1, 249, '2015-06-01'), (2, 249, '2010-01-04'), (2, 856, '2019-02-03');
+INSERT INTO CODETABLES VALUES (1, 'Phone Type');
+INSERT INTO TABLEENTRIES VALUES (1, 1, 'Email');
+INSERT INTO ADDRESSPHONES VALUES (1, 1, 'ann@example.com');
+INSERT INTO PY7ATTRIBUTETYPES VALUES (1, '1st Loan No');
+INSERT INTO PY7EMPLOYEESATTRIBUTES VALUES (2, 1, 'L-7', NULL, NULL);
+INSERT INTO PY7COMPTYPES VALUES (1, 'REG', 2), (2, 'Salary', 2), (3, 'SH401kP', 1), (4, 'SH401A', 1), (5, 'SAFEHARBOR', 1), (6, 'DISCRCONTR', 1), (7, 'SH LOAN', 1);
+INSERT INTO PY7EMPLOYEECOMPTYPES VALUES (11, 1, 1), (13, 1, 3), (15, 1, 5), (22, 2, 2), (24, 2, 4), (26, 2, 6), (27, 2, 7), (31, 3, 1);
+INSERT INTO PY7CALCULATIONS VALUES (1, 1, 1, '2026-03-06', 2000.00), (2, 2, 1, '2026-03-06', 3000.00), (3, 1, 2, '2026-03-13', 1887.50), (4, 2, 2, '2026-03-13', 3000.00), (5, 3, 2, '2026-03-13', 800.00);
+INSERT INTO PY7ALLOCATIONS VALUES (1, 1, 11, 80.00, 2000.00), (2, 1, 13, 0, 100.00), (3, 2, 22, 0, 3000.00),
+  (4, 3, 11, 75.50, 1887.50), (5, 3, 13, 0, 94.38), (6, 3, 15, 0, 56.63),
+  (7, 4, 22, 0, 3000.00), (8, 4, 24, 0, 150.00), (9, 4, 26, 0, 210.00), (10, 4, 27, 0, 25.00), (11, 5, 31, 40.00, 800.00);
