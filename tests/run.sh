@@ -9,11 +9,13 @@ if [ -n "$missing" ]; then
 fi
 dotnet build tests/FE401kReporter.Tests.vbproj
 dotnet build stubs/TdsServer/TdsServer.vbproj
-su postgres -c "dropdb --if-exists fe_test; dropdb --if-exists fe_empty" 2>/dev/null || true
+bash stubs/TdsServer/setup-postgres.sh fe fepass
+su postgres -c "dropdb --if-exists fe_test; dropdb --if-exists fe_empty"
 bash stubs/TdsServer/setup-postgres.sh fe fepass fe_test fe_empty
-PGPASSWORD=fepass psql -q -h 127.0.0.1 -U fe -d fe_test -f tests/data/fe_data.sql
+PGPASSWORD=fepass psql -q -v ON_ERROR_STOP=1 -h 127.0.0.1 -U fe -d fe_test -f tests/data/fe_data.sql
 dotnet stubs/TdsServer/bin/Debug/net10.0/TdsServer.dll 14330 &
 server=$!
+for i in $(seq 60); do (echo > /dev/tcp/127.0.0.1/14330) 2>/dev/null && break; sleep 0.5; done
 work=$(mktemp -d)
 trap 'kill $server; rm -rf "$work"' EXIT
 runner=${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe

@@ -14,5 +14,5 @@ until as_pg "pg_isready -q"; do sleep 1; done
 for db in "$@"; do
   [ "$(as_pg "psql -tAc \"select 1 from pg_database where datname = '$db'\"")" = 1 ] && continue
   as_pg "createdb -O '$user' '$db'"
-  PGPASSWORD=$password psql -q -h 127.0.0.1 -U "$user" -d "$db" -f "$(dirname "$0")/fe_schema.sql"
+  PGPASSWORD=$password psql -q -v ON_ERROR_STOP=1 -h 127.0.0.1 -U "$user" -d "$db" -f "$(dirname "$0")/fe_schema.sql"
 done
