@@ -47,4 +47,17 @@ Public Class ConnectionTests
         Assert.Empty(main.listBoxPayrollEnd.Items)
         main.Close()
     End Sub
+
+    <Fact>
+    Public Sub GetSSNs_WithAWrongSqlPassword_ShowsTheConnectionSettingsAndTheError()
+        WriteFEData("E001,111-11-1111")
+        StoreSettings("fe_test", 0)
+        Settings.SQLUserPassword = "wrong"
+        Dim main As frmMain = ShowMain()
+        Dim texts As List(Of String) = Answer(AddressOf main.btnGetSSNsfromFE.PerformClick)
+        Assert.Equal("SQL Database Connection failed.  Settings for connection:" & vbCrLf & "Database:[fe_test]" & vbCrLf & "Data Source:[" & SqlSource & "]", texts(0))
+        Assert.StartsWith("Login failed for user 'fe'.", texts(1))
+        Assert.Empty(main.listBoxPayrollEnd.Items)
+        main.Close()
+    End Sub
 End Class

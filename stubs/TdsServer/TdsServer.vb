@@ -89,8 +89,7 @@ Module TdsServer
                 End Select
                 Send(s, reply, packetSize)
             Loop
-        Catch ex As EndOfStreamException
-        Catch ex As IOException
+        Catch ex As Exception ' the client left, or its connection broke: end this connection only
         Finally
             If pg IsNot Nothing Then pg.Dispose()
             client.Close()
@@ -198,7 +197,7 @@ Module TdsServer
                 Next
                 WriteDone(w, &H10, &HC1, rows.Count)
             End Using
-        Catch ex As Exception When TypeOf ex Is NpgsqlException OrElse TypeOf ex Is InvalidCastException
+        Catch ex As Exception
             WriteError(w, 50000, 16, ex.Message)
             WriteDone(w, 2, 0, 0)
         End Try
