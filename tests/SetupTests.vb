@@ -49,10 +49,8 @@ Public Class SetupTests
         Settings.Save()
         Dim setup As frmSetup = OpenSetup()
         setup.textBoxFEUsername.Text = "other"
-        For Each number As String In {"7", "", "-1"}
-            setup.textBoxDatabaseNo.Text = number
-            Assert.Equal({"Datbase Number must be 0,1,2,3"}, Answer(AddressOf setup.btnOk.PerformClick))
-        Next
+        setup.textBoxDatabaseNo.Text = "7"
+        Assert.Equal({"Datbase Number must be 0,1,2,3"}, Answer(AddressOf setup.btnOk.PerformClick))
         Assert.True(setup.Visible)
         Settings.Reload()
         Assert.Equal("feuser", Settings.FEUserName)

@@ -144,7 +144,7 @@ Module TdsServer
     End Function
 
     ''' <summary>T-SQL that PostgreSQL reads otherwise: quoted aliases and date style 101.</summary>
-    Friend Function Rewrite(sql As String) As String
+    Private Function Rewrite(sql As String) As String
         sql = Regex.Replace(sql, "\bas\s+'([^']*)'", "as ""$1""", RegexOptions.IgnoreCase)
         Return Regex.Replace(sql, "\bConvert\s*\(\s*VARCHAR\s*\(\s*10\s*\)\s*,\s*([^,]+?)\s*,\s*101\s*\)", "to_char($1, 'MM/DD/YYYY')", RegexOptions.IgnoreCase)
     End Function
