@@ -74,7 +74,11 @@ Public Class frmSetup
     Private Sub btnTestFE_Click(sender As Object, e As EventArgs) Handles btnTestFE.Click
         Dim fe As _FE_API = New FE_API
 
-        ' This test skips the 0 to 3 check in Ok, so empty or non-numeric text makes CInt throw.
+        ' This test skips the 0 to 3 check in Ok, but empty or non-numeric text would make CInt throw.
+        If Not IsNumeric(textBoxDatabaseNo.Text) Then
+            MessageBox.Show("Datbase Number must be 0,1,2,3")
+            Exit Sub
+        End If
         If fe.Init("YOUR-SERIAL-NUMBER", textBoxFEUsername.Text, textBoxFEPassword.Text, CInt(textBoxDatabaseNo.Text), "", AppMode.amStandalone) = True Then
             MessageBox.Show("FE Connection Successful.")
         Else
@@ -108,6 +112,7 @@ Public Class frmSetup
             sqlConn = New SqlConnection(ConnectionString)
             ' Success is shown only if Open returns without throwing.
             sqlConn.Open()
+            sqlConn.Close()
 
         Catch ex As Exception
             MessageBox.Show("SQL Database Connection failed.")

@@ -13,6 +13,8 @@ Public Class ConnectionTests
         setup.textBoxFEPassword.Text = "fepw"
         setup.textBoxDatabaseNo.Text = "1"
         Assert.Equal({"FE Connection failed."}, Answer(AddressOf setup.btnTestFE.PerformClick))
+        setup.textBoxDatabaseNo.Text = ""
+        Assert.Equal({"Datbase Number must be 0,1,2,3"}, Answer(AddressOf setup.btnTestFE.PerformClick))
         setup.Close()
     End Sub
 
