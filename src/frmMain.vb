@@ -46,9 +46,9 @@ Public Class frmMain
                 cc.s_emp_id = emp_str
                 cc.s_member_ssn = name_str
 
-                ' Hashtable.Add throws on a key already present, so two employees with the same
-                ' USERDEFINEDID end the load with an exception.
-                ht.Add(emp_str, cc)
+                ' Two employees with the same USERDEFINEDID share one key; the later one replaces
+                ' the earlier, so the load goes on.
+                ht(emp_str) = cc
                 ' Both fields are copied into clsEmployee before CloseDown is called on the item.
                 Emp.CloseDown()
             Next
@@ -57,10 +57,9 @@ Public Class frmMain
         Else
             mainFormStatusLabel.Text = "API Initialization failed."
             Cursor = Cursors.Default
+            Exit Sub
         End If
 
-        ' Runs whether or not the API started. On failure ht is not cleared and keeps whatever an
-        ' earlier load put in it.
         PopulatePayrollEndListBox()
         Cursor = Cursors.Default
         mainFormStatusLabel.Text = "Employees retrieved from FE."

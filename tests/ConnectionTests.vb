@@ -30,10 +30,16 @@ Public Class ConnectionTests
     End Sub
 
     <Fact>
-    Public Sub GetSSNs_ListsThePayrollBatchesNewestFirst()
-        WriteFEData("E001,111-11-1111")
+    Public Sub GetSSNs_ListsThePayrollBatchesNewestFirst_OnlyAfterTheFESignIn()
+        WriteFEData("E001,111-11-1111", "E001,999-99-9999", ",444-44-4444", ",555-55-5555")
         StoreSettings("fe_test", 0)
+        Settings.FEPassword = "wrong"
         Dim main As frmMain = ShowMain()
+        Assert.Empty(Answer(AddressOf main.btnGetSSNsfromFE.PerformClick))
+        Assert.Equal("API Initialization failed.", main.mainFormStatusLabel.Text)
+        Assert.Empty(main.listBoxPayrollEnd.Items)
+        Assert.True(main.btnGetSSNsfromFE.Enabled)
+        Settings.FEPassword = "fepw"
         Assert.Empty(Answer(AddressOf main.btnGetSSNsfromFE.PerformClick))
         Assert.Equal({"03/20/2026 103 Week 12", "03/13/2026 102 Week 11", "03/06/2026 101 Week 10"}, main.listBoxPayrollEnd.Items.Cast(Of String))
         Assert.Equal("Employees retrieved from FE.", main.mainFormStatusLabel.Text)
