@@ -118,6 +118,8 @@ Public Class frmMain
             mainFormStatusLabel.Text = msg_str
             MessageBox.Show(msg_str)
             Cursor = Cursors.Default
+            rdr.Close()
+            cnn.Close()
             Exit Sub
         End If
 
@@ -306,6 +308,8 @@ Public Class frmMain
             mainFormStatusLabel.Text = msg_str
             MessageBox.Show(msg_str)
             Cursor = Cursors.Default
+            rdr.Close()
+            cnn.Close()
             Exit Sub
         End If
 
@@ -555,7 +559,13 @@ Public Class frmMain
                 Cursor = Cursors.Default
                 ' Yes stops the run; No skips only this employee and goes on with the next row.
                 If MessageBox.Show("Do you want to STOP processing?", "Continue processing?",
-                                   MessageBoxButtons.YesNo) = DialogResult.Yes Then Exit Sub
+                                   MessageBoxButtons.YesNo) = DialogResult.Yes Then
+                    ' The rows written so far reach the file, and the file is released.
+                    SW.Close()
+                    rdr.Close()
+                    cnn.Close()
+                    Exit Sub
+                End If
                 Continue Do
             End If
 
@@ -617,12 +627,12 @@ Public Class frmMain
                     ' Field order must match the 21 standard header columns. Numbers are written
                     ' in their default string form, without fixed decimals.
                     s_inputRecord = String.Format("{0},{1},{2},{3},{4},{5},{6},{7},{8},{9},{10},{11},{12},{13},{14},{15},{16},{17},{18},{19},{20}",
-                    s_emp_id,
-                    full_name,
-                    s_address1,
-                    s_city,
-                    s_state,
-                    s_zip1,
+                    CsvField(s_emp_id),
+                    CsvField(full_name),
+                    CsvField(s_address1),
+                    CsvField(s_city),
+                    CsvField(s_state),
+                    CsvField(s_zip1),
                     s_dd_dob,
                     s_dd_hire_date,
                     s_social_str,
@@ -640,33 +650,33 @@ Public Class frmMain
                     s_401kAfterTax_str)
                 Else
                     s_inputRecord = String.Format("{0},{1},{2},{3:0.00},{4:0.00},{5:0.00},{6:0.00},{7},{8:0.00},{9},{10},{11},{12},{13},{14},{15},{16},{17},{18},{19},{20},{21},{22:0.00},{23:0.00},{24:0.00},{25:0.00},{26}",
-                                       first_name, ' first
-                                       last_name, ' last
+                                       CsvField(first_name), ' first
+                                       CsvField(last_name), ' last
                                        s_social_str, ' ssn
                                        Convert.ToDecimal(s_401kPreTax_str), ' EE Deferral
                                        Convert.ToDecimal(s_401kAfterTax_str), 'EE Roth
                                        Convert.ToDecimal(s_pct_7_str), 'ER nonelective
                                        Convert.ToDecimal(s_pct_3_str), ' SH nonelective
-                                       loanNo, ' first loan no
+                                       CsvField(loanNo), ' first loan no
                                        Convert.ToDecimal(s_Loan_str), 'first loan pmt
-                                       s_address1, ' addr line 1
+                                       CsvField(s_address1), ' addr line 1
                                        "", ' addr line 2
                                        "", ' addr line 3
-                                       s_city,
-                                       s_state, 'state
-                                       s_zip1, ' zip
-                                       eMail, ' email addr
+                                       CsvField(s_city),
+                                       CsvField(s_state), 'state
+                                       CsvField(s_zip1), ' zip
+                                       CsvField(eMail), ' email addr
                                        s_dd_dob, 'DOB
                                        s_dd_hire_date, 'doh
                                        s_dd_rehire, 'rehire date
                                        s_dd_start_date, 'status change date
-                                       statusChangeReason, 'status change reason
+                                       CsvField(statusChangeReason), 'status change reason
                                        s_Deduction_Type, 'loc
                                        Convert.ToDecimal(d_period_hours), ' period hours
                                        Convert.ToDecimal(d_GrossComp), ' period gross comp
                                        Convert.ToDecimal(s_ytd_hours_str), ' ytd hours
                                        Convert.ToDecimal(YTDGroup), ' ytd gross comp
-                                       unionNRA) ' union or nra
+                                       CsvField(unionNRA)) ' union or nra
                 End If
                 SW.WriteLine(s_inputRecord)
             End If
@@ -871,6 +881,17 @@ Public Class frmMain
             IO.Directory.CreateDirectory(s_Path)
         End If
     End Sub
+
+    ''' <summary>
+    ''' Puts a text field in double quotes, with any quote inside doubled, when it holds a comma, a
+    ''' quote or a line break, so the field keeps its own column in the CSV record.
+    ''' </summary>
+    Private Function CsvField(ByVal s_Field As String) As String
+        If s_Field.IndexOfAny({","c, """"c, ControlChars.Cr, ControlChars.Lf}) = -1 Then
+            Return s_Field
+        End If
+        Return """" & s_Field.Replace("""", """""") & """"
+    End Function
 
     ''' <summary>
     ''' Returns True when the file is absent or deleted, and False when the delete throws.

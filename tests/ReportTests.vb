@@ -27,7 +27,7 @@ Public Class ReportTests
         Assert.Equal({
             "Employee ID,Employee Name,Mailing Address,City,State,Zip,DOB,DOH,SSN,DOT,Rehire,LOC,Hours,YTD Hours,Gross,YTD Gross,401k PreTax,Loan,3%,7%,401k AfterTax",
             "E001,Ann B Smith,12 Main StApt 4,Springfield,IL,62701,01/02/1980,06/01/2015,111-11-1111,,,0001,75.50,155.50,1887.50,3887.50,94.38,0,56.63,0,0",
-            "E002,Bob Jones,9 Oak Ave,Peoria,IL,61602,05/06/1975,01/04/2010,222-22-2222,,02/03/2019,0001,80,160,3000.00,6000.00,0,25.00,0,210.00,150.00"},
+            "E002,Bob Jones,""9 Oak Ave, Suite 2"",Peoria,IL,61602,05/06/1975,01/04/2010,222-22-2222,,02/03/2019,0001,80,160,3000.00,6000.00,0,25.00,0,210.00,150.00"},
             ReportFor(0))
     End Sub
 
@@ -36,7 +36,7 @@ Public Class ReportTests
         Assert.Equal({
             "First Name,Last Name,SSN,EE Deferral,EE Roth,ER Nonelective,SH Nonelective,1st Loan No,1st Loan Pmt,Address Line 1,Address Line 2,Address Line 3,City,State,Zip Code,Email Address,Birth Date,Hire Date,Rehire Date,Status Change Date,Status Change Reason,Location,Period Hours,Period Gross Comp,YTD Hours,YTD Gross Comp,Union or NRA",
             "Ann,Smith,111-11-1111,94.38,0.00,0.00,56.63,,0.00,12 Main StApt 4,,,Springfield,IL,62701,ann@example.com,01/02/1980,06/01/2015,,,,0001,75.50,1887.50,155.50,3887.50,",
-            "Bob,Jones,222-22-2222,0.00,150.00,210.00,0.00,L-7,25.00,9 Oak Ave,,,Peoria,IL,61602,,05/06/1975,01/04/2010,02/03/2019,,,0001,80.00,3000.00,160.00,6000.00,"},
+            "Bob,Jones,222-22-2222,0.00,150.00,210.00,0.00,L-7,25.00,""9 Oak Ave, Suite 2"",,,Peoria,IL,61602,,05/06/1975,01/04/2010,02/03/2019,,,0001,80.00,3000.00,160.00,6000.00,"},
             ReportFor(1))
     End Sub
 
@@ -54,6 +54,7 @@ Public Class ReportTests
 
         Assert.Equal(asked, RunReport(main, DialogResult.OK, DialogResult.Yes))
         Assert.NotEqual("Task Complete.", main.mainFormStatusLabel.Text)
+        Assert.StartsWith("Employee ID,", Assert.Single(File.ReadAllLines(ReportFile)))
         Assert.False(main.btnGetSSNsfromFE.Enabled)
         main.Close()
     End Sub

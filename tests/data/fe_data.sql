@@ -2,7 +2,7 @@
 INSERT INTO PY7CALCBATCH VALUES (1, 101, 'Week 10', '2026-03-06', '2026-03-10'), (2, 102, 'Week 11', '2026-03-13', '2026-03-17'), (3, 103, 'Week 12', '2026-03-20', '2026-03-24');
 INSERT INTO NAME VALUES (1, 'Ann B Smith', 'Ann', 'B', 'Smith', '1980-01-02', '000-00-0001'), (2, 'Bob Jones', 'Bob', NULL, 'Jones', '1975-05-06', NULL), (3, 'Cy Lee', 'Cy', NULL, 'Lee', NULL, NULL);
 INSERT INTO PY7EMPLOYEES VALUES (1, 'E001', 1), (2, 'E002', 2), (3, 'E003', 3);
-INSERT INTO ADDRESS VALUES (1, E'12 Main St\r\nApt 4', 'Springfield', 'IL', '62701'), (2, '9 Oak Ave', 'Peoria', 'IL', '61602');
+INSERT INTO ADDRESS VALUES (1, E'12 Main St\r\nApt 4', 'Springfield', 'IL', '62701'), (2, '9 Oak Ave, Suite 2', 'Peoria', 'IL', '61602');
 INSERT INTO ADDRESSLINKS VALUES (1, 1, 4), (2, 2, 4);
 INSERT INTO PY7EVENTS VALUES (1, 249, '2015-06-01'), (2, 249, '2010-01-04'), (2, 856, '2019-02-03');
 INSERT INTO CODETABLES VALUES (1, 'Phone Type');
