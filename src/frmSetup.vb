@@ -26,7 +26,7 @@ Public Class frmSetup
         ' FormatStyle 0 means original format; any other stored value loads unchecked and is saved
         ' back as 1.
         If checkOriginalFormat.Checked = True Then
-            My.Settings.FormatStyle = 0
+            My.Settings.FormatStyle = FORMAT_STYLES.STANDARD
         Else
             My.Settings.FormatStyle = 1
         End If
@@ -49,7 +49,7 @@ Public Class frmSetup
         textSQLUserName.Text = My.Settings.SQLUserName
         textSQLPassword.Text = My.Settings.SQLUserPassword
         checkUseSQLAuthentication.Checked = My.Settings.chkUseSQLAuthentication
-        If My.Settings.FormatStyle = 0 Then
+        If My.Settings.FormatStyle = FORMAT_STYLES.STANDARD Then
             checkOriginalFormat.Checked = True
         Else
             checkOriginalFormat.Checked = False
