@@ -91,7 +91,6 @@ Public Class frmSetup
     Private Sub btnTestSQL_Click(sender As Object, e As EventArgs) Handles btnTestSQL.Click
         Dim ConnectionString As String = ""
         Dim sqlConn As SqlConnection
-        Dim blnCloseCursor As Boolean = True
 
         Try
             Dim builder As New SqlConnectionStringBuilder()
@@ -101,8 +100,7 @@ Public Class frmSetup
                     builder.DataSource = textBoxDatabaseInstance.Text
                     builder.IntegratedSecurity = True
                     ConnectionString = builder.ConnectionString
-                ' blnCloseCursor is always True here, so this branch runs when the box is checked.
-                Case blnCloseCursor
+                Case True
                     builder.InitialCatalog = textBoxDatabase.Text
                     builder.DataSource = textBoxDatabaseInstance.Text
                     builder.UserID = textSQLUserName.Text
