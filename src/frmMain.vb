@@ -29,7 +29,7 @@ Public Class frmMain
         mainFormStatusLabel.Text = "Connecting with FE API."
 
         If (FE.Init("API_SERIAL_NUMBER", My.Settings.FEUserName, My.Settings.FEPassword, My.Settings.DatabaseNo, "", AFNDotNetAPI.AppMode.amStandalone) = True) Then
-            Dim emp_str, name_str As String, cc As clsEmployee
+            Dim emp_str, ssn_str As String, cc As clsEmployee
             mainFormStatusLabel.Text = "API Initialized."
             Emps.Init(FE.SessionContext, True)
 
@@ -41,10 +41,10 @@ Public Class frmMain
                 ' This USERDEFINEDID is the key later matched against emp.USERDEFINEDID from SQL,
                 ' so the report finds an SSN only when both sides hold the same text.
                 emp_str = Emp(EPYEMPLOYEESFields.PYEMPLOYEES_fld_USERDEFINEDID)
-                name_str = Emp(EPYEMPLOYEESFields.PYEMPLOYEES_fld_EMPLOYEESSN)
+                ssn_str = Emp(EPYEMPLOYEESFields.PYEMPLOYEES_fld_EMPLOYEESSN)
                 cc = New clsEmployee
                 cc.s_emp_id = emp_str
-                cc.s_member_ssn = name_str
+                cc.s_member_ssn = ssn_str
 
                 ' Two employees with the same USERDEFINEDID share one key; the later one replaces
                 ' the earlier, so the load goes on.
