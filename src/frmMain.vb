@@ -79,8 +79,8 @@ Public Class frmMain
         Dim cnn As SqlConnection
         Dim select_cmd As SqlCommand
         Dim rdr As SqlDataReader
-        Dim d_temp As Object
-        Dim sdt_temp As Object
+        Dim periodEndDate As Object
+        Dim listItemText As Object
         Dim prependNum As Object, payDateDesc As Object
 
         ' try connecting to SQL Database to retrieve periods
@@ -130,9 +130,9 @@ Public Class frmMain
             ' Ordinals follow the select list: 0 batch number, 1 description, 2 period range end
             ' date.
             If rdr.IsDBNull(2) Then
-                d_temp = ""
+                periodEndDate = ""
             Else
-                d_temp = rdr.GetDateTime(2)
+                periodEndDate = rdr.GetDateTime(2)
             End If
 
             If rdr.IsDBNull(0) Then
@@ -150,9 +150,9 @@ Public Class frmMain
 
             ' The date is turned to text in the current culture's format; the report relies on
             ' that text containing no space.
-            sdt_temp = d_temp & " " & prependNum & " " & payDateDesc
+            listItemText = periodEndDate & " " & prependNum & " " & payDateDesc
 
-            listBoxPayrollEnd.Items.Add(sdt_temp)
+            listBoxPayrollEnd.Items.Add(listItemText)
         Loop
 
         rdr.Close()
