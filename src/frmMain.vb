@@ -179,16 +179,16 @@ Public Class frmMain
 
         Dim full_name, first_name, middle_name, last_name, s_address1, s_zip1, s_city, s_state As String
         Dim d_birth_date, d_hire_date, d_DOT, d_rehire As Date
-        Dim s_Deduction_Type As String
+        Dim s_location As String
         Dim d_GrossComp As Decimal
         Dim d_period_hours As Decimal
         Dim s_ytd_hours_str As String
-        Dim YTDGroup As String
+        Dim s_ytd_gross_str As String
         Dim s_pct_3_str, s_pct_7_str As String
         Dim s_401kAfterTax_str As String
         Dim s_401kPreTax_str As String
         Dim s_Loan_str As String
-        Dim s_emp_id, s_payPeriodEndDate, eMail, s_inputRecord, s_dd_start_date As String
+        Dim s_emp_id, s_payPeriodEndDate, eMail, s_inputRecord, s_dd_status_change As String
         Dim s_social_str, s_dd_dob, s_dd_hire_date, s_dd_dot, s_dd_rehire, s_year_start As String
         Dim loanNo, statusChangeReason, unionNRA As String
         Dim statusChangeDate As Date
@@ -421,9 +421,9 @@ Public Class frmMain
             End If
 
             If rdr.IsDBNull(LOCATION) Then
-                s_Deduction_Type = ""
+                s_location = ""
             Else
-                s_Deduction_Type = rdr.GetString(LOCATION)
+                s_location = rdr.GetString(LOCATION)
             End If
 
             If rdr.IsDBNull(COMPTYPE_HOURS) Then
@@ -447,9 +447,9 @@ Public Class frmMain
             End If
 
             If rdr.IsDBNull(YTD_GROSSPAY) Then
-                YTDGroup = 0
+                s_ytd_gross_str = 0
             Else
-                YTDGroup = rdr.GetDecimal(YTD_GROSSPAY)
+                s_ytd_gross_str = rdr.GetDecimal(YTD_GROSSPAY)
             End If
 
             If rdr.IsDBNull(YTD_SH401P) Then
@@ -598,9 +598,9 @@ Public Class frmMain
             End If
 
             If statusChangeDate = Nothing Then
-                s_dd_start_date = ""
+                s_dd_status_change = ""
             Else
-                s_dd_start_date = statusChangeDate.ToString("d")
+                s_dd_status_change = statusChangeDate.ToString("d")
             End If
 
             s_inputRecord = ""
@@ -612,7 +612,7 @@ Public Class frmMain
 
                 ' Every written row carries "0001" in the location column, replacing the value
                 ' read from the query.
-                s_Deduction_Type = "0001"
+                s_location = "0001"
 
                 ' Employees with a Salary allocation in this period get fixed hours: 80 for the
                 ' period and 80 times the year-to-date Salary count. For example, a count of 6
@@ -638,11 +638,11 @@ Public Class frmMain
                     s_social_str,
                     s_dd_dot,
                     s_dd_rehire,
-                    s_Deduction_Type,
+                    s_location,
                     d_period_hours,
                     s_ytd_hours_str,
                     d_GrossComp,
-                    YTDGroup,
+                    s_ytd_gross_str,
                     s_401kPreTax_str,
                     s_Loan_str,
                     s_pct_3_str,
@@ -669,13 +669,13 @@ Public Class frmMain
                                        s_dd_dob, 'DOB
                                        s_dd_hire_date, 'doh
                                        s_dd_rehire, 'rehire date
-                                       s_dd_start_date, 'status change date
+                                       s_dd_status_change, 'status change date
                                        CsvField(statusChangeReason), 'status change reason
-                                       s_Deduction_Type, 'loc
+                                       s_location, 'loc
                                        Convert.ToDecimal(d_period_hours), ' period hours
                                        Convert.ToDecimal(d_GrossComp), ' period gross comp
                                        Convert.ToDecimal(s_ytd_hours_str), ' ytd hours
-                                       Convert.ToDecimal(YTDGroup), ' ytd gross comp
+                                       Convert.ToDecimal(s_ytd_gross_str), ' ytd gross comp
                                        CsvField(unionNRA)) ' union or nra
                 End If
                 SW.WriteLine(s_inputRecord)
