@@ -672,8 +672,8 @@ Public Class frmMain
                                        s_dd_status_change, 'status change date
                                        CsvField(statusChangeReason), 'status change reason
                                        s_location, 'loc
-                                       Convert.ToDecimal(d_period_hours), ' period hours
-                                       Convert.ToDecimal(d_GrossComp), ' period gross comp
+                                       d_period_hours, ' period hours
+                                       d_GrossComp, ' period gross comp
                                        Convert.ToDecimal(s_ytd_hours_str), ' ytd hours
                                        Convert.ToDecimal(s_ytd_gross_str), ' ytd gross comp
                                        CsvField(unionNRA)) ' union or nra
