@@ -172,7 +172,6 @@ Public Class frmMain
         Dim cnn As SqlConnection
         Dim select_cmd As SqlCommand
         Dim rdr As SqlDataReader
-        Dim SqlCommandText As Object
         Dim s_path As String
         Dim s_CSV_File As String
         Dim SW As IO.StreamWriter
@@ -287,9 +286,7 @@ Public Class frmMain
         End Try
         select_cmd = cnn.CreateCommand
 
-        SqlCommandText = GetSqlCommandText()
-
-        select_cmd.CommandText = SqlCommandText
+        select_cmd.CommandText = GetSqlCommandText()
 
         ' Uses the same unpadded year-month-day form as the file name. For any four-digit year the
         ' first four characters are the year, so the year start is that year followed by "-01-01".
